@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Configuration.Install
 Imports System.ServiceProcess
 
-Public Class ProjectInstaller
+<RunInstaller(True)> Public Class ProjectInstaller
     Inherits System.Configuration.Install.Installer
 
     ' Required by the Component Designer
