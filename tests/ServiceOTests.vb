@@ -6,8 +6,8 @@ Imports Xunit
 Public Class ServiceOTests
 
     ' mono-service catches USR1, USR2 and TERM only after OnStart has run; a signal sent before that ends it.
-    Private Shared Function HandlesSignals(ByVal lockFile As String) As Boolean
-        Dim status = File.ReadAllLines("/proc/" & File.ReadAllText(lockFile).Trim() & "/status")
+    Private Shared Function HandlesSignals(ByVal service As Process) As Boolean
+        Dim status = File.ReadAllLines("/proc/" & service.Id & "/status")
         Return (Convert.ToInt64(status.First(Function(line) line.StartsWith("SigCgt:")).Substring(7).Trim(), 16) And &H4A00) = &H4A00
     End Function
 
@@ -26,11 +26,11 @@ Public Class ServiceOTests
                 For Each signal In {"-USR1", "-USR2", "-TERM"}
                     written += 1
                     Dim deadline = DateTime.Now.AddSeconds(30)
-                    While Not (EventLog.Exists("ServiceOneLog") AndAlso New EventLog("ServiceOneLog").Entries.Count = written AndAlso HandlesSignals(lockFile))
+                    While Not (EventLog.Exists("ServiceOneLog") AndAlso New EventLog("ServiceOneLog").Entries.Count = written AndAlso HandlesSignals(service))
                         Assert.True(DateTime.Now < deadline, "timed out")
                         Threading.Thread.Sleep(100)
                     End While
-                    Process.Start("kill", signal & " " & File.ReadAllText(lockFile).Trim()).WaitForExit()
+                    Process.Start("kill", signal & " " & service.Id).WaitForExit()
                 Next
                 Assert.True(service.WaitForExit(30000))
                 written += 1
